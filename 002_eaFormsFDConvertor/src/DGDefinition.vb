@@ -70,7 +70,7 @@ Class DGDefinition
             Me.triplets = DeserialiseDGTripletsArraylist(dgDefAsStrings.triplets)
             Me.columns = DeserialiseDGColumnArraylist(dgDefAsStrings.rows)
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            velvivanLogger.reportException(ex.ToString, "")
         End Try
         Return Nothing
     End Function
@@ -97,7 +97,7 @@ Class DGDefinition
 
             Return triplets
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            velvivanLogger.reportException(ex.ToString, "")
         End Try
         Return Nothing
     End Function
@@ -120,7 +120,7 @@ Class DGDefinition
 
             Return rows
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            velvivanLogger.reportException(ex.ToString, "")
         End Try
         Return Nothing
     End Function
@@ -160,7 +160,7 @@ Public Class DGTripletBinder
             ' ends in the exception below.
             toReturn = System.Type.GetType(String.Format("{0}, {1}", typeName, assemblyName))
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            velvivanLogger.reportException(ex.ToString, "")
             toReturn = Nothing
         End Try
         ' This check is outside the Try, so the SerializationException reaches the formatter's
@@ -209,7 +209,7 @@ Public Class DGColumnBinder
 
             toReturn = System.Type.GetType(String.Format("{0}, {1}", typeName, assemblyName))
         Catch ex As Exception
-            reportException(ex.ToString, "")
+            velvivanLogger.reportException(ex.ToString, "")
             toReturn = Nothing
         End Try
         If toReturn IsNot Nothing AndAlso (toReturn Is GetType(ArrayList) OrElse toReturn Is GetType(DGColumn)) Then

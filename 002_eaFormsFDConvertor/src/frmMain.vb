@@ -94,7 +94,7 @@ Public Class frmMain
 
             ' The count is only logged when FDs() gives a list.
             If FormStore.FS_FormStore.RTFS.FDs() IsNot Nothing Then
-                PririLia.velvivanLogger.write("Loaded " & FormStore.FS_FormStore.RTFS.FDs().Count & " Form definitions", PririLia.velvivanLogger.VELVIVANLogLevel.Info, "")
+                PririLia.velvivanLogger.write("Loaded " & FormStore.FS_FormStore.RTFS.FDs().Count & " Form definitions", PririLia.velvivanLogger.VELVIVANLogLevel.Information, "")
             End If
 
         Catch ex As Exception

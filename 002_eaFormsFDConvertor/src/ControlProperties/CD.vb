@@ -44,7 +44,7 @@ Public MustInherit Class CD
   ''' <remarks>Only public to expose it to the property settings form</remarks>
   Dim _name As String = NoNameSet
   <Description("Control name"), Category("Description")> _
-  Property name As String
+  Property name As String Implements I_ControlProperties.name
     Get
       ' The synthesised name is stored back into _name, so it is fixed by the ControlID at the
       ' first read. For example, a check box with ControlID 7 becomes "CheckBox_7". Reading the

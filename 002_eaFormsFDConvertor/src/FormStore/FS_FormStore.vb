@@ -121,7 +121,7 @@ Namespace FormStore
 
 
         Friend Sub hello()
-            write("FormStore loaded", VELVIVANLogLevel.Normal, "")
+            write("FormStore loaded", VELVIVANLogLevel.Information, "")
         End Sub
 
         Friend Sub New()
@@ -250,17 +250,17 @@ Namespace FormStore
                 Dim newscript As String
                 Dim dtscript As String = pScript
                 'first check whether the design time script matches the runtime script language
-                If Left(pScript, 7) = JScript Then
+                If Strings.Left(pScript, 7) = JScript Then
                     RTScript = JScript
                     ' InStr is 1-based. Right keeps everything after position i, so the cut runs
                     ' through the first newline character. With no newline, i is 0 and nothing is
                     ' cut.
                     Dim i As Integer = InStr(dtscript, Environment.NewLine)
-                    dtscript = Right(dtscript, Len(dtscript) - i)
-                ElseIf Left(pScript, 8) = VBScript Then
+                    dtscript = Strings.Right(dtscript, Len(dtscript) - i)
+                ElseIf Strings.Left(pScript, 8) = VBScript Then
                     RTScript = VBScript
                     Dim i As Integer = InStr(dtscript, Environment.NewLine)
-                    dtscript = Right(dtscript, Len(dtscript) - i)
+                    dtscript = Strings.Right(dtscript, Len(dtscript) - i)
                 End If
 
                 newscript = RTScript & vbCrLf

@@ -156,7 +156,7 @@ Namespace FormStore
             lastFilenameused = ""
             Dim wasWaitCursor As Boolean = False
             Try
-                If Cursor.Current = Cursors.WaitCursor Then
+                If Windows.Forms.Cursor.Current = Cursors.WaitCursor Then
                     wasWaitCursor = True
                 End If
                 Dim unusedText As String
@@ -188,11 +188,11 @@ Namespace FormStore
                         fileContent = reader.ReadToEnd
                         reader.Close()
                     Else
-                        write("Definition load - File does not exist, filename = " & importFilename, VELVIVANLogLevel.Normal, "")
+                        write("Definition load - File does not exist, filename = " & importFilename, VELVIVANLogLevel.Information, "")
                         Return ""
                     End If
                 Catch notFoundEx As System.IO.FileNotFoundException
-                    write("autoload File not found - so ignoring", VELVIVANLogLevel.Normal, "")
+                    write("autoload File not found - so ignoring", VELVIVANLogLevel.Information, "")
                     Return ""
                 Catch openEx As Exception
                     reportException("Open auto load file exception", openEx.ToString)
@@ -230,7 +230,7 @@ Namespace FormStore
                     pTitle = "save form store"
                 End If
                 If _FS_Forms.Count < 1 Then
-                    write("No form definitions to save", VELVIVANLogLevel.Normal, "")
+                    write("No form definitions to save", VELVIVANLogLevel.Information, "")
                     Return ""
                 End If
                 If pSaveAsPrompt Then
@@ -303,7 +303,7 @@ Namespace FormStore
                     ' since the declaration names no encoding.
                     writer = New System.IO.StreamWriter(pFileName, False, System.Text.Encoding.UTF8)
                     If writer Is Nothing Then
-                        write("saveContextsToFile failed to save file", VELVIVANLogLevel.Normal, "")
+                        write("saveContextsToFile failed to save file", VELVIVANLogLevel.Information, "")
                         Return ""
                     End If
                     writer.Write(xmlString)
@@ -455,13 +455,13 @@ Namespace FormStore
                                                 ' prefix. A decode failure is reported and leaves
                                                 ' PreLoadScript as it was.
                                                 If sAttribute.nodeValue <> "" Then
-                                                    If Left(sAttribute.nodeValue, lcdtBin) = cdtBin Then
+                                                    If Strings.Left(sAttribute.nodeValue, lcdtBin) = cdtBin Then
                                                         Dim script_base64 As String
-                                                        script_base64 = Right(sAttribute.nodeValue, Len(sAttribute.nodeValue) - lcdtBin)
+                                                        script_base64 = Strings.Right(sAttribute.nodeValue, Len(sAttribute.nodeValue) - lcdtBin)
                                                         Dim decoded_script() As Byte = Convert.FromBase64String(script_base64)
 
                                                         myFD.PreLoadScript = System.Text.Encoding.UTF8.GetString(decoded_script)
-                                                    ElseIf Left(sAttribute.nodeValue, lcdtText) = cdtText Then
+                                                    ElseIf Strings.Left(sAttribute.nodeValue, lcdtText) = cdtText Then
                                                         myFD.PreLoadScript = ""
                                                     Else
                                                         Dim decoded_script() As Byte = Convert.FromBase64String(sAttribute.nodeValue)
@@ -477,7 +477,7 @@ Namespace FormStore
                                         Case cFormUseMetaType
                                             myFD.useMetaTypes = sAttribute.nodeValue
                                         Case Else
-                                            write("Form attributes not covered " & sAttribute.value, VELVIVANLogLevel.Normal, "")
+                                            write("Form attributes not covered " & sAttribute.value, VELVIVANLogLevel.Information, "")
                                     End Select
                                 Next
 
@@ -585,19 +585,19 @@ Namespace FormStore
                                                         End Try
 
                                                     Case cControlDefaultValue
-                                                        If Left(sAttribute.nodeValue, lcdtBin) = cdtBin Then
+                                                        If Strings.Left(sAttribute.nodeValue, lcdtBin) = cdtBin Then
                                                             Dim script_base64 As String
-                                                            script_base64 = Right(sAttribute.nodeValue, Len(sAttribute.nodeValue) - lcdtBin)
+                                                            script_base64 = Strings.Right(sAttribute.nodeValue, Len(sAttribute.nodeValue) - lcdtBin)
                                                             Try
                                                                 Dim decoded_script() As Byte = Convert.FromBase64String(script_base64)
                                                                 myControl.DefaultValue = System.Text.Encoding.UTF8.GetString(decoded_script)
                                                             Catch ex As Exception
                                                                 reportException("Failed to convert script on save :" & myControl.Name & " on form " & myFD.Name & " Message: " & ex.ToString, "")
                                                             End Try
-                                                        ElseIf Left(sAttribute.nodeValue, lcdtText) = cdtText Then
+                                                        ElseIf Strings.Left(sAttribute.nodeValue, lcdtText) = cdtText Then
                                                             ' The text prefix is stripped and the rest is kept
                                                             ' as it is.
-                                                            myControl.DefaultValue = Right(sAttribute.nodeValue, Len(sAttribute.nodeValue) - lcdtText)
+                                                            myControl.DefaultValue = Strings.Right(sAttribute.nodeValue, Len(sAttribute.nodeValue) - lcdtText)
                                                         Else
                                                             ' The decoding depends on Value, so cValue must come
                                                             ' before cDefault. If it comes later, a base64
@@ -1045,7 +1045,7 @@ Namespace FormStore
                 Next
             Catch ex As Exception
                 RTFS._SavingMessages = RTFS._SavingMessages & "Error in xml save" & ex.ToString & vbCrLf
-                write("Error in xml save" & ex.ToString, VELVIVANLogLevel.Normal, "")
+                write("Error in xml save" & ex.ToString, VELVIVANLogLevel.Information, "")
             End Try
             RaiseEvent WriteMessage("Number of Form Definitions export = " & fdcount)
             RaiseEvent WriteMessage("Number of controls exported = " & controlcount)

@@ -120,7 +120,7 @@ Namespace OldFormDefinitions
                 Me.IncludeDefaultScript = pCD.IncludeDefaultScript
                 Me.DGDefinition = pCD.DGDefinition
             Catch ex As Exception
-                reportException("Control definition copy constructor exception ", ex.ToString)
+                velvivanLogger.reportException("Control definition copy constructor exception ", ex.ToString)
             End Try
 
         End Sub

@@ -1,0 +1,6 @@
+''' <summary>
+''' Tells the steps of the main window.
+''' </summary>
+Public Class frmHelp
+
+End Class
