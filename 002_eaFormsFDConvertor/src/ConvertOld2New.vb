@@ -108,13 +108,15 @@ Public Class ConvertOld2New
                     End If
                     Select Case buffer.action
                         Case "Next Package"
+                            ' The NextPackage setter resets the package name and GUID, so they are
+                            ' set after it.
+                            buffer.NextPackage = pCD.NextPlace
                             buffer.NextPackageName = pCD.Value
                             buffer.NextPackageGUID = pCD.DefaultValue
-                            buffer.NextPackage = pCD.NextPlace
                         Case "Save and Next Package"
+                            buffer.NextPackage = pCD.NextPlace
                             buffer.NextPackageName = pCD.Value
                             buffer.NextPackageGUID = pCD.DefaultValue
-                            buffer.NextPackage = pCD.NextPlace
                         Case "Next Form"
                             ' When NextPlace is the literal "Next place", the form name comes from
                             ' DefaultValue instead. Any other NextPlace string is used as is.

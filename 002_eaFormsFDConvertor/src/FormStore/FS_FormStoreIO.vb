@@ -490,7 +490,7 @@ Namespace FormStore
                                         'then we have version 1.0 - backimage always would have been assigned
                                     Case Else
                                         Dim fdVersionNumber As Single = Convert.ToSingle(myFD.FDVersion)
-                                        If fdVersionNumber > 1.1 Then
+                                        If fdVersionNumber > 1.1! Then
                                             RaiseEvent WriteMessage("**** Form " & myFD.Name & " is in Form Definition Format version " & fdVersionNumber & " and has not been imported ****")
                                             ' Select Case is not a loop, so this continues the
                                             ' form loop and drops the form and its controls.
