@@ -101,6 +101,9 @@ Public Class ConvertorWindowTests
                    Ui.ChooseFile("Load file", clickedName)
                    DoubleClick(main.tbImportFilename, "OnMouseDoubleClick")
                    Assert.Equal(clickedName, Saved.ImportFileName)
+                   Ui.WhenShown("Load file", Sub(dialog) Ui.AllControls(dialog).OfType(Of Button).First(Function(b) b.Text = "Cancel").PerformClick())
+                   main.btSelectImportFilename.PerformClick()
+                   Assert.Equal(clickedName, main.tbImportFilename.Text)
 
                    Dim exportName As String = Ui.TempPath("chosen export.xml")
                    Ui.ChooseFile("Select output filename", exportName)

@@ -148,6 +148,14 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub HexColoursKeepOrDropTheirAlpha()
+        Assert.Equal(Color.FromArgb(128, 255, 0, 0), eaFormsFDConvertor.util.ColourConversions.convertHexARGBtoSDColor("80FF0000"))
+        Assert.Equal(Color.FromArgb(255, 245, 245, 245), eaFormsFDConvertor.util.ColourConversions.convertHexARGBtoSDColor("F5F5F5"))
+        Assert.Equal(Color.FromArgb(255, 255, 0, 0), eaFormsFDConvertor.util.ColourConversions.convertHexRGBtoSDColor("80FF0000"))
+        Assert.Equal("FF0000", eaFormsFDConvertor.util.ColourConversions.convertSDColorToRGBHEXString(Color.FromArgb(128, 255, 0, 0)))
+    End Sub
+
+    <Fact>
     Public Sub ExportWritesEveryFormInTheNewFormat()
         Ui.Run(Sub()
                    Dim main As frmMain = ImportedWindow()
