@@ -71,7 +71,7 @@ Public Class ConvertorWindowTests
                    main.Close()
 
                    Dim shownAgain As Boolean = False
-                   Ui.WhenShown("**** WARNING  ****", Sub(shown)
+                   Dim watch As Windows.Forms.Timer = Ui.WhenShown("**** WARNING  ****", Sub(shown)
                                                          shownAgain = True
                                                          shown.Close()
                                                      End Sub)
@@ -80,6 +80,7 @@ Public Class ConvertorWindowTests
                    Application.DoEvents()
                    Threading.Thread.Sleep(200)
                    Application.DoEvents()
+                   watch.Dispose()
                    Assert.False(shownAgain)
                    main.Close()
                End Sub)

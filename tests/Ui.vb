@@ -47,9 +47,10 @@ Friend Module Ui
 
     ''' <summary>
     ''' Calls pAnswer with the first shown window whose caption is pCaption, once the code under
-    ''' test opens it; a modal window goes on waiting until pAnswer closes it.
+    ''' test opens it; a modal window goes on waiting until pAnswer closes it. Disposing the
+    ''' returned timer stops the watch.
     ''' </summary>
-    Friend Sub WhenShown(ByVal pCaption As String, ByVal pAnswer As Action(Of Form))
+    Friend Function WhenShown(ByVal pCaption As String, ByVal pAnswer As Action(Of Form)) As Windows.Forms.Timer
         Dim poll As New Windows.Forms.Timer With {.Interval = 50}
         AddHandler poll.Tick, Sub()
                                   Dim shown As Form = Application.OpenForms.Cast(Of Form).FirstOrDefault(Function(f) f.Visible AndAlso f.Text = pCaption)
@@ -59,7 +60,8 @@ Friend Module Ui
                                   End If
                               End Sub
         poll.Start()
-    End Sub
+        Return poll
+    End Function
 
     ''' <summary>
     ''' Types pFilename into the file dialog captioned pCaption and presses its Open or Save button.
