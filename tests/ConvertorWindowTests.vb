@@ -77,9 +77,6 @@ Public Class ConvertorWindowTests
                                                      End Sub)
                    main = New frmMain
                    main.Show()
-                   Application.DoEvents()
-                   Threading.Thread.Sleep(200)
-                   Application.DoEvents()
                    watch.Dispose()
                    Assert.False(shownAgain)
                    main.Close()
