@@ -88,7 +88,7 @@ Public Class VelvivanLoggerTests
     End Sub
 
     <Fact>
-    Public Sub TheLogFileIsNamedInTheWindowAndTakesEveryShownLine()
+    Public Sub TheLogFileIsNamedInTheWindowAndTakesEveryLineWithTracingOnOrOff()
         Ui.Run(Sub()
                    StartTracing(VELVIVANLogLevel.Exception)
                    LogFileOn = True
@@ -98,8 +98,13 @@ Public Class VelvivanLoggerTests
                    Dim root As String = My.Computer.FileSystem.SpecialDirectories.MyDocuments & "\" & LogFileRoot
                    Assert.Matches("^\d{8}_\d{6}\.txt$", logFilename.Substring(root.Length))
                    Assert.StartsWith(root, logFilename)
+                   TraceWindow.Close()
+                   Dim untraced As String = "an untraced line " & Guid.NewGuid.ToString
+                   write(untraced)
                    Using reader As New IO.StreamReader(New IO.FileStream(logFilename, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.ReadWrite))
-                       Assert.Contains(line, reader.ReadToEnd)
+                       Dim logged As String = reader.ReadToEnd
+                       Assert.Contains(line, logged)
+                       Assert.Contains(untraced, logged)
                    End Using
                End Sub)
     End Sub
@@ -122,11 +127,14 @@ Public Class VelvivanLoggerTests
     Public Sub ClearMarkerAndCopyWorkOnTheLines()
         Ui.Run(Sub()
                    StartTracing(VELVIVANLogLevel.Exception)
-                   write("a line to clear")
+                   write("a line to open the window")
+                   TraceWindow.BTClear.PerformClick()
+                   write("a line to clear", VELVIVANLogLevel.Information, "its details")
                    TraceWindow.BTClear.PerformClick()
                    Assert.Empty(Lines())
                    TraceWindow.btMarker.PerformClick()
                    Assert.Contains("==================", Lines().Single)
+                   Assert.False(TraceWindow.btMoreDetails.Enabled)
                    TraceWindow.BTCopyToClipboard.PerformClick()
                    Assert.Equal("Trace Information" & vbCrLf & "==========================" & vbCrLf & vbCrLf & Lines().Single & vbCrLf, Clipboard.GetText)
                End Sub)

@@ -119,6 +119,7 @@ Public Class velvivanLogger
             If (level <= _TraceLevel) Then
                 ' Should trace to list
                 '  then we further filter on trace level
+                s = CStr(Now) & " -  " & s
                 If (_TracingOn) Then
                     ' Show window
                     Call EnsureTraceWindowAvailable()
@@ -134,7 +135,6 @@ Public Class velvivanLogger
                         theTraceWindow.LBTrace.Items.Add(machineName)
 
                     End If
-                    s = CStr(Now) & " -  " & s
                     theTraceWindow.LBTrace.Items.Add(s)
                     ' Selecting the new line raises SelectedIndexChanged, which finds no details
                     ' yet and disables More details. addDetails runs afterwards and enables it
@@ -144,15 +144,15 @@ Public Class velvivanLogger
                         theTraceWindow.addDetails(details)
                     End If
                     theTraceWindow.Refresh()
-                    '
-                    ' Also write information to a file if required
-                    If _LogFileOn And Not myStreamWriter Is Nothing Then
-                        ' WriteLine adds its own line end, so each entry is followed by a blank
-                        ' line in the file.
-                        s = s & vbCrLf
-                        myStreamWriter.WriteLine(s)
-                        theTraceWindow.tbLogFilename.Text = _logFileName
-                    End If
+                End If
+                '
+                ' Also write information to a file if required, whether or not tracing is on
+                If _LogFileOn And Not myStreamWriter Is Nothing Then
+                    ' WriteLine adds its own line end, so each entry is followed by a blank
+                    ' line in the file.
+                    s = s & vbCrLf
+                    myStreamWriter.WriteLine(s)
+                    theTraceWindow.tbLogFilename.Text = _logFileName
                 End If
                 ShowWindow(_TracingOn)
             End If
@@ -366,6 +366,8 @@ Public Class velvivanLogger
     Private Sub BTClear_Click(ByVal sender As System.Object, _
                               ByVal e As System.EventArgs) Handles BTClear.Click
         LBTrace.Items.Clear()
+        ' The details are keyed by line index, so they go with the lines.
+        detailsDictionary.Clear()
     End Sub
 
 
@@ -412,8 +414,8 @@ Public Class velvivanLogger
 
     Private Sub btMoreDetails_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btMoreDetails.Click
         Dim currentIndex As Integer = LBTrace.SelectedIndex
-        ' Index 0 is skipped. SelectedIndex -1, meaning nothing is selected, simply finds no key.
-        If currentIndex <> 0 Then
+        ' SelectedIndex -1, meaning nothing is selected, is skipped.
+        If currentIndex <> -1 Then
             If detailsDictionary.ContainsKey(currentIndex) Then
                 MsgBox(detailsDictionary(currentIndex), MsgBoxStyle.SystemModal, "Error details")
             End If
@@ -433,7 +435,7 @@ Public Class velvivanLogger
 
     Private Sub LBTrace_SelectedIndexChanged(sender As Object, e As EventArgs) Handles LBTrace.SelectedIndexChanged
         Dim currentIndex As Integer = LBTrace.SelectedIndex
-        btMoreDetails.Enabled = If(currentIndex <> 0, _
+        btMoreDetails.Enabled = If(currentIndex <> -1, _
                                 detailsDictionary.ContainsKey(currentIndex),
                                 False)
     End Sub
