@@ -133,6 +133,58 @@ Public Class ImportExportTests
     End Sub
 
     <Fact>
+    Public Sub AFileThatDoesNotParseFailsTheImportAndKeepsTheStore()
+        Ui.Run(Sub()
+                   Dim broken As String = Ui.TempPath("broken.xml")
+                   IO.File.WriteAllText(broken, "<eaFormProfiles><F fName=""Broken"">")
+                   FS_FormStore.RTFS = New FS_FormStore
+                   FS_FormStore.RTFS.LoadFDs(DataFile)
+                   Assert.Equal("", FS_FormStore.RTFS.LoadFDs(broken))
+                   Assert.Equal(2, FS_FormStore.RTFS.FDs.Count)
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub VersionsAndFontsReadTheSameUnderACommaDecimalCulture()
+        Ui.Run(Sub()
+                   Dim written As String = CD.FromFont(New Font("Arial", 9.5!))
+                   Dim kept As Globalization.CultureInfo = Threading.Thread.CurrentThread.CurrentCulture
+                   Threading.Thread.CurrentThread.CurrentCulture = New Globalization.CultureInfo("de-DE")
+                   Try
+                       FS_FormStore.RTFS = New FS_FormStore
+                       FS_FormStore.RTFS.LoadFDs(DataFile)
+                       Assert.Equal({"Requirement", "Use Case"}, FS_FormStore.RTFS.FDs.Select(Function(f) f.Name))
+                       Assert.Equal(9.5!, CD.ToFont(written).SizeInPoints)
+                   Finally
+                       Threading.Thread.CurrentThread.CurrentCulture = kept
+                   End Try
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub SemicolonFontStringsGiveTheirSizeStylesAndCharset()
+        Dim font As Font = eaFormsFDConvertor.util.FontConversions.convertFontInString2SDFontUK("font=Arial;fontsz=90;bold=1;italic=1;ul=0;charset=2;pitch=0;")
+        Assert.Equal(9.0!, font.SizeInPoints)
+        Assert.Equal(FontStyle.Bold Or FontStyle.Italic, font.Style)
+        Assert.Equal(CByte(2), font.GdiCharSet)
+        Assert.False(font.GdiVerticalFont)
+        Assert.True(eaFormsFDConvertor.util.FontConversions.convertFontInString2SDFontUK("font=Arial;fontsz=100;bold").Bold)
+    End Sub
+
+    <Fact>
+    Public Sub CopiesOfControlsKeepEverySetting()
+        Dim check As New CheckBoxProperties(New CheckBoxProperties With {.DisplayText = "Agreed", .TextAlign = "TopLeft", .SaveOnChange = True})
+        Assert.Equal({"Agreed", "TopLeft"}, {check.DisplayText, check.TextAlign})
+        Assert.True(check.SaveOnChange)
+        Assert.Equal("Visit", New LinkLabelProperties(New LinkLabelProperties With {.DisplayText = "Visit"}).DisplayText)
+        Dim button As New ButtonProperties(New ButtonProperties With {.Script = "MsgBox 1", .DisplayText = "Go", .TextAlign = "TopRight"})
+        Assert.Equal({"MsgBox 1", "Go", "TopRight"}, {button.Script, button.DisplayText, button.TextAlign})
+        Assert.Equal("None", New TextBoxProperties(New TextBoxProperties With {.BorderStyle = "None"}).BorderStyle)
+        Assert.Equal("None", New RichTextBoxProperties(New RichTextBoxProperties With {.BorderStyle = "None"}).BorderStyle)
+        Assert.Equal("FixedSingle", New TextBoxProperties(eaFormsFDConvertor.velvivanObject.velvivanObjectType.Element, "Summary", 1, 2, 3, 4).BorderStyle)
+    End Sub
+
+    <Fact>
     Public Sub TheGridBinderRefusesATypeThatIsNotATriplet()
         Ui.Run(Sub()
                    Dim stream As New IO.MemoryStream
@@ -210,6 +262,19 @@ Public Class ImportExportTests
                    Assert.Equal("{PKG-GUID}", CType(controls(11), ButtonProperties).NextPackageGUID)
                    Assert.Equal("child stereotype", CType(controls(12), ButtonProperties).TargetChildStereotype)
                    main.Close()
+               End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ExportMergesTheDefaultScriptIntoAnEmptyPreLoadScript()
+        Ui.Run(Sub()
+                   Dim definitions As String = Ui.TempPath("default script.xml")
+                   IO.File.WriteAllText(definitions, "<eaFormProfiles><F fName=""Plain"" fDscript=""True"" fPLScript=""""><C/></F></eaFormProfiles>")
+                   FS_FormStore.RTFS = New FS_FormStore
+                   FS_FormStore.RTFS.LoadFDs(definitions)
+                   Dim exported As String = Ui.TempPath("exported.xml")
+                   FS_FormStore.RTFS.SaveFormStore(exported, "", False, False)
+                   Assert.Equal("dt=bin:base64;" & Base64("VBScript" & vbCrLf & vbCrLf), XDocument.Load(exported).Root.Elements.Single.Attribute("fPLScript").Value)
                End Sub)
     End Sub
 

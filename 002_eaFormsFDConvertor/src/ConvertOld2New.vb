@@ -111,11 +111,11 @@ Public Class ConvertOld2New
                             ' The NextPackage setter resets the package name and GUID, so they are
                             ' set after it.
                             buffer.NextPackage = pCD.NextPlace
-                            buffer.NextPackageName = pCD.Value
+                            buffer.NextPackageName = pCD.NextPlace
                             buffer.NextPackageGUID = pCD.DefaultValue
                         Case "Save and Next Package"
                             buffer.NextPackage = pCD.NextPlace
-                            buffer.NextPackageName = pCD.Value
+                            buffer.NextPackageName = pCD.NextPlace
                             buffer.NextPackageGUID = pCD.DefaultValue
                         Case "Next Form"
                             ' When NextPlace is the literal "Next place", the form name comes from

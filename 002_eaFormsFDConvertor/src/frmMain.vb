@@ -79,6 +79,8 @@ Public Class frmMain
     Private Sub btImportFile_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles btImportFile.Click
 
         Try
+            ' RTFS is Nothing when the warning was not accepted at start.
+            If FormStore.FS_FormStore.RTFS Is Nothing Then Return
             'first remove items in RTFS which are previously loaded
             FormStore.FS_FormStore.RTFS.clear()
             ' The text box wins over the saved name, so a typed path is used and saved.

@@ -92,6 +92,9 @@ Namespace ControlProperties
                 Me.NextFormName = pCD.NextFormName
                 Me.TargetChildStereotype = pCD.TargetChildStereotype
                 Me.TargetParentStereotype = pCD.TargetParentStereotype
+                Me.Script = pCD.Script
+                Me.DisplayText = pCD.DisplayText
+                Me.TextAlign = pCD.TextAlign
                 ' The NextPackage setter overwrites NextPackageGUID and NextPackageName, so those
                 ' two fields must be copied after this line to keep the source values.
                 Me.NextPackage = pCD.NextPackage

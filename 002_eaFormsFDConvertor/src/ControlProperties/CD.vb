@@ -264,11 +264,10 @@ Public MustInherit Class CD
   ''' </returns>
   Public Shared Function FromFont(f As Font) As String
     If Not f Is Nothing Then
-      ' The text is whatever FontConverter produces (name, size with unit, style). It uses the
-      ' current culture's list separator, so a file written under one culture may not parse under
-      ' another.
+      ' The text is whatever FontConverter produces (name, size with unit, style), in the invariant
+      ' culture, so a file written under one culture parses under another.
       Dim fc As System.ComponentModel.TypeConverter = TypeDescriptor.GetConverter(GetType(Font))
-      Return fc.ConvertToString(f)
+      Return fc.ConvertToInvariantString(f)
     End If
     Return ""
   End Function
@@ -283,7 +282,7 @@ Public MustInherit Class CD
     Dim fc As System.ComponentModel.TypeConverter = TypeDescriptor.GetConverter(GetType(Font))
     ' DirectCast is needed because ConvertFromString returns Object. Unparsable text raises an
     ' exception rather than returning Nothing.
-    Return DirectCast(fc.ConvertFromString(value), Font)
+    Return DirectCast(fc.ConvertFromInvariantString(value), Font)
   End Function
 
   ''' <summary>Flag to allow control to automatically resize</summary>
@@ -405,6 +404,7 @@ Public MustInherit Class CD
         If GetImageFormat(imageData) <> ImageFormat.unknown Then
           Dim ms As New System.IO.MemoryStream(imageData, 0, imageData.Length)
           ms.Write(imageData, 0, imageData.Length)
+          ms.Position = 0
           ' The stream is left open on purpose, because an Image created from a stream keeps
           ' reading from it for its lifetime.
           _BackImage = Image.FromStream(ms, True)
@@ -426,7 +426,7 @@ Public MustInherit Class CD
   ''' <summary>
   ''' Compares the leading bytes with each signature array in turn, and the first match wins. Take
   ''' on a shorter array yields fewer items, so too-short input gives unknown instead of throwing.
-  ''' JPEG data matches only when its first four bytes equal one of the two arrays listed.
+  ''' JPEG data matches on its start-of-image marker followed by any other marker.
   ''' </summary>
   Private Shared Function GetImageFormat(ByVal bytes As Byte()) As ImageFormat
     ' The BMP and GIF signatures are the ASCII bytes of these tags.
@@ -435,7 +435,7 @@ Public MustInherit Class CD
     Dim png As Byte() = New Byte() {137, 80, 78, 71}
     Dim tiff As Byte() = New Byte() {73, 73, 42}
     Dim tiff2 As Byte() = New Byte() {77, 77, 42}
-    Dim jpeg As Byte() = New Byte() {255, 216, 255, 224}
+    Dim jpeg As Byte() = New Byte() {255, 216, 255}
     Dim jpeg2 As Byte() = New Byte() {255, 216, 255, 225}
 
     If bmp.SequenceEqual(bytes.Take(bmp.Length)) Then Return ImageFormat.bmp

@@ -140,8 +140,9 @@ Public Class CheckBoxProperties
       ' unique properties
       DefaultState = pCD.DefaultState
       Datasource = pCD.Datasource
-      ' SaveOnChange is not copied; copies always start with it False.
-      SaveOnChange = False
+      DisplayText = pCD.DisplayText
+      TextAlign = pCD.TextAlign
+      SaveOnChange = pCD.SaveOnChange
     Catch ex As Exception
       PririLia.velvivanLogger.reportException("Control definition copy constructor exception ", ex.ToString)
     End Try

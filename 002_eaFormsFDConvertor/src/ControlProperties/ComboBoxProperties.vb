@@ -158,6 +158,7 @@ Public Class ComboBoxProperties
       Datasource = pCD.Datasource
       DefaultValue = pCD.DefaultValue
       Mandatory = pCD.Mandatory
+      SaveOnChange = pCD.SaveOnChange
     Catch ex As Exception
       PririLia.velvivanLogger.reportException("Control definition copy constructor exception ", ex.ToString)
     End Try

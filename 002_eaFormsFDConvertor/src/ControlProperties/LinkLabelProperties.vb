@@ -145,12 +145,13 @@ Public Class LinkLabelProperties : Inherits CD
             Me.Anchor = pCD.Anchor
             Me.Autosize = pCD.Autosize
 
-            ' BorderStyle and TextAlign go through their setters, so updateControl runs during
-            ' construction.
+            ' BorderStyle, TextAlign and DisplayText go through their setters, so updateControl
+            ' runs during construction.
             Me.BorderStyle = pCD.BorderStyle
             Me.TextAlign = pCD.TextAlign
             Me.LinkURL = pCD.LinkURL
             Me.URLArgument = pCD.URLArgument
+            Me.DisplayText = pCD.DisplayText
 
         Catch ex As Exception
             reportException("Control definition copy constructor exception ", ex.ToString)

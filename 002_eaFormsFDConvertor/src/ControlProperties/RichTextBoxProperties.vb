@@ -127,7 +127,8 @@ Description("Indicates that a warning is presented to the user should they try t
 
     ''' <summary>
     ''' A Nothing pCD throws on the first read, and the exception is reported and swallowed, leaving
-    ''' the field defaults. isReadOnly goes through its setter, so updateControl runs while copying.
+    ''' the field defaults. isReadOnly and BorderStyle go through their setters, so updateControl
+    ''' runs while copying.
     ''' </summary>
     Sub New(ByVal pCD As RichTextBoxProperties)
         Try
@@ -150,6 +151,7 @@ Description("Indicates that a warning is presented to the user should they try t
             Me.DefaultText = pCD.DefaultText
             Me.isReadOnly = pCD.isReadOnly
             Me.Mandatory = pCD.Mandatory
+            Me.BorderStyle = pCD.BorderStyle
 
         Catch ex As Exception
             reportException("Control definition copy constructor exception ", ex.ToString)

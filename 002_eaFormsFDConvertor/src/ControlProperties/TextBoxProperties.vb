@@ -133,7 +133,8 @@ Description("Indicates that a warning is presented to the user should they try t
     'copy constructor
     Public Sub New(ByVal pCD As TextBoxProperties)
         ' A Nothing pCD throws on the first read; the exception is reported and swallowed, and the
-        ' object keeps its defaults. TextAlign and isReadOnly call updateControl while copying.
+        ' object keeps its defaults. TextAlign, isReadOnly and BorderStyle call updateControl while
+        ' copying.
         Try
             ' This is the only copy constructor here that copies ControlID, so a copy keeps the
             ' source's ControlID.
@@ -158,6 +159,7 @@ Description("Indicates that a warning is presented to the user should they try t
             Me.TextAlign = pCD.TextAlign
             Me.isReadOnly = pCD.isReadOnly
             Me.Mandatory = pCD.Mandatory
+            Me.BorderStyle = pCD.BorderStyle
         Catch ex As Exception
             reportException("Control definition copy constructor exception ", ex.ToString)
         End Try
@@ -174,7 +176,7 @@ Description("Indicates that a warning is presented to the user should they try t
         Me.y = py
         Me.width = pw
         Me.height = ph
-        Me.BorderStyle = pName
+        Me.BorderStyle = "FixedSingle"
         Me.DefaultValue = "Set default value"
         Me.Anchor = "RL"
         Me.Datasource = pName

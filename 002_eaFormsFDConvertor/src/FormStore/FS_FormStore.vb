@@ -128,10 +128,6 @@ Namespace FormStore
 
         End Sub
 
-        ''' <summary>
-        ''' _FS_Forms can be Nothing after a load whose XML failed to parse, because ImportFDs
-        ''' assigns the converter's Nothing result directly.
-        ''' </summary>
         Friend Sub clear()
             If _FS_Forms Is Nothing Then
                 'do nothing

@@ -200,8 +200,10 @@ Namespace FormStore
                 End Try
 
                 If pLoadForms Then
-                    ' A parse failure returns Nothing, which leaves _FS_Forms as Nothing.
-                    _FS_Forms = ConvertXMLStringtoArrayOfFDs(fileContent)
+                    Dim loadedFDs As List(Of FormDefinition) = ConvertXMLStringtoArrayOfFDs(fileContent)
+                    ' A parse failure returns Nothing, which keeps the store and fails the load.
+                    If loadedFDs Is Nothing Then Return ""
+                    _FS_Forms = loadedFDs
                 Else
                     ' Appending over a Nothing result raises a NullReferenceException. The outer
                     ' Catch reports it and returns "", with the store unchanged.
@@ -306,8 +308,11 @@ Namespace FormStore
                         write("saveContextsToFile failed to save file", VELVIVANLogLevel.Information, "")
                         Return ""
                     End If
-                    writer.Write(xmlString)
-                    writer.Close()
+                    Try
+                        writer.Write(xmlString)
+                    Finally
+                        writer.Close()
+                    End Try
                     ' Saved is set only after the write has finished.
                     For Each savedFD As FormDefinition In fdsToSave
                         savedFD.Saved = True
@@ -432,6 +437,7 @@ Namespace FormStore
                                                     ' the lifetime of an Image built from it.
                                                     Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(bytes, 0, bytes.Length)
                                                     ms.Write(bytes, 0, bytes.Length)
+                                                    ms.Position = 0
                                                     myFD.BackImage = Image.FromStream(ms, True)
                                                 End If
                                             Catch ex As Exception
@@ -489,7 +495,7 @@ Namespace FormStore
                                     Case ""
                                         'then we have version 1.0 - backimage always would have been assigned
                                     Case Else
-                                        Dim fdVersionNumber As Single = Convert.ToSingle(myFD.FDVersion)
+                                        Dim fdVersionNumber As Single = Convert.ToSingle(myFD.FDVersion, System.Globalization.CultureInfo.InvariantCulture)
                                         If fdVersionNumber > 1.1! Then
                                             RaiseEvent WriteMessage("**** Form " & myFD.Name & " is in Form Definition Format version " & fdVersionNumber & " and has not been imported ****")
                                             ' Select Case is not a loop, so this continues the
@@ -556,6 +562,7 @@ Namespace FormStore
 
                                                                 Dim ms As System.IO.MemoryStream = New System.IO.MemoryStream(bytes, 0, bytes.Length)
                                                                 ms.Write(bytes, 0, bytes.Length)
+                                                                ms.Position = 0
                                                                 myControl.BackImage = Image.FromStream(ms, True)
                                                             End If
                                                         Catch ex As Exception
@@ -706,9 +713,9 @@ Namespace FormStore
         End Enum
         ''' <summary>
         ''' Compares the leading bytes with each signature, and the first match wins. An array
-        ''' shorter than a signature never matches it, so an empty array gives unknown. Only the two
-        ''' listed JPEG headers count as JPEG, and any other header gives unknown, so the load skips
-        ''' that image.
+        ''' shorter than a signature never matches it, so an empty array gives unknown. JPEG data
+        ''' matches on its start-of-image marker followed by any other marker. Any other header
+        ''' gives unknown, so the load skips that image.
         ''' </summary>
         Public Shared Function GetImageFormat(ByVal bytes As Byte()) As ImageFormat
             Dim bmp = System.Text.Encoding.ASCII.GetBytes("BM")
@@ -716,7 +723,7 @@ Namespace FormStore
             Dim png As Byte() = {137, 80, 78, 71}
             Dim tiff As Byte() = {73, 73, 42}
             Dim tiff2 As Byte() = {77, 77, 42}
-            Dim jpeg As Byte() = {255, 216, 255, 224}
+            Dim jpeg As Byte() = {255, 216, 255}
             Dim jpeg2 As Byte() = {255, 216, 255, 225}
 
             If bmp.SequenceEqual(bytes.Take(bmp.Length)) Then
@@ -942,10 +949,10 @@ Namespace FormStore
                             End If
 
                             formAttr = xmlDoc.createAttribute(cPreLoadScript)
-                            ' This tests the original script, so an empty pre-load script is still
-                            ' written empty on export. It is written as the bare text prefix,
-                            ' which the loader reads back as "".
-                            If myFD.PreLoadScript <> "" Then
+                            ' This tests the script to write, so an export that merges the default
+                            ' script writes it even for an empty pre-load script. An empty script is
+                            ' written as the bare text prefix, which the loader reads back as "".
+                            If myscript <> "" Then
 
                                 Dim script_bytes As [Byte]() = System.Text.Encoding.UTF8.GetBytes(myscript)
                                 formAttr.nodeValue = cdtBin & System.Convert.ToBase64String(script_bytes)

@@ -43,7 +43,7 @@ Namespace util
             Dim s2() As String = Split(sFont, " ")
 
             ' Any property missing from the string keeps the value of the system default font.
-            Dim sFontFaceName As String = Drawing.SystemFonts.DefaultFont.FontFamily.ToString
+            Dim sFontFaceName As String = Drawing.SystemFonts.DefaultFont.FontFamily.Name
             Dim fSize As Single = Drawing.SystemFonts.DefaultFont.SizeInPoints
             Dim fFontStyle As FontStyle = Drawing.SystemFonts.DefaultFont.Style
             Dim fUnits As GraphicsUnit = GraphicsUnit.Point
@@ -59,9 +59,9 @@ Namespace util
                         sAll = Trim(sAll)
                         Dim s3() As String = Split(sAll, "=")
                         sProperty = s3(0)
-                        ' A part with no "=" throws here, and the outer Catch returns the Arial
-                        ' default.
-                        sValue = s3(1)
+                        ' A part with no "=", such as "bold" above, is a flag that is on; an
+                        ' empty part, as after the trailing ";", matches no property.
+                        sValue = If(s3.Length > 1, s3(1), "1")
 
                         Select Case sProperty
                             Case "font"
@@ -71,21 +71,21 @@ Namespace util
                                 ' fontsz is stored in tenths of a point, so "fontsz=85" gives 8.5.
                                 fSize = CDbl(sValue) / 10
                             Case "bold"
-                                If fontSizeFloat = 1 Then
-                                    fFontStyle = FontStyle.Bold
+                                If CSng(sValue) = 1 Then
+                                    fFontStyle = fFontStyle Or FontStyle.Bold
                                 End If
                             Case "italic"
-                                If fontSizeFloat = 1 Then
-                                    fFontStyle = FontStyle.Italic
+                                If CSng(sValue) = 1 Then
+                                    fFontStyle = fFontStyle Or FontStyle.Italic
                                 End If
                             Case "ul"
-                                If fontSizeFloat = 1 Then
-                                    fFontStyle = FontStyle.Underline
+                                If CSng(sValue) = 1 Then
+                                    fFontStyle = fFontStyle Or FontStyle.Underline
                                 End If
                             Case "charset"
-                                fGdiCharSet = CByte(fontSizeFloat)
+                                fGdiCharSet = CByte(sValue)
                             Case "pitch"
-                                fGdiVerticalFont = Not fontSizeFloat = 0
+                                fGdiVerticalFont = Not CSng(sValue) = 0
                         End Select
                     Next
                     ' Only the semicolon format passes the vertical-font flag to the Font
@@ -202,7 +202,7 @@ Namespace util
                 sVerticalFont = pFont.GdiVerticalFont.ToString
                 sFontStyle = pFont.Style.ToString
 
-                fontstring = "[Font: Name=" + sFontFaceName + ", Size=" + sFontSize + ", Units=3, GdiCharSet=" + sCharset + ", GidVerticalFont=" + sVerticalFont + ", Style=" + sFontStyle + "]"
+                fontstring = "[Font: Name=" + sFontFaceName + ", Size=" + sFontSize + ", Units=3, GdiCharSet=" + sCharset + ", GdiVerticalFont=" + sVerticalFont + ", Style=" + sFontStyle + "]"
             Catch ex As Exception
                 reportException("Failed to save font as string : " + ex.ToString, "")
                 ' Fallback text describing the same Arial 8.25pt font as the reader's default.
