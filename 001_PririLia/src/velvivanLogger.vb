@@ -343,7 +343,7 @@ Public Class velvivanLogger
     End Sub
 
     'Handle form closing - ensure settings are saved in user.config file ready for next program run
-    Private Sub frmInlineFormatting_FormClosed( _
+    Private Sub velvivanLogger_FormClosed( _
                     ByVal sender As System.Object, _
                     ByVal e As System.Windows.Forms.FormClosedEventArgs _
                     ) Handles Me.FormClosed
