@@ -6,7 +6,6 @@ Imports PririLia.velvivanLogger
 Imports eaFormsFDConvertor.support
 Imports eaFormsFDConvertor.velvivanObject
 Imports eaFormsFDConvertor.FormDefinitions.FormDefinition
-Imports eaFormsFDConvertor.velvivanObject.velvivanSimpleObject
 Imports eaFormsFDConvertor.ControlProperties
 Imports System.Windows.Forms
 Imports System.Drawing.Image

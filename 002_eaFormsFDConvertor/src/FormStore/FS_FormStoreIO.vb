@@ -5,7 +5,6 @@ Imports PririLia.velvivanLogger
 Imports eaFormsFDConvertor.support
 Imports eaFormsFDConvertor.velvivanObject
 Imports eaFormsFDConvertor.FormDefinitions.FormDefinition
-Imports eaFormsFDConvertor.velvivanObject.velvivanSimpleObject
 Imports eaFormsFDConvertor.ControlProperties
 Imports System.Drawing
 Imports System.Windows.Forms
