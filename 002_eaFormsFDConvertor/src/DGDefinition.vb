@@ -47,14 +47,10 @@ Class DGDefinition
     ''' previous values.
     ''' </summary>
     Function DeSerialise(ByVal pEncodedText As String) As DGDefinition
-        Dim dgdef As New DGDefinition
-        Dim dgDefAsStrings As New eaFormsFDConvertor.DGDefinitionAsStrings
+        Dim dgDefAsStrings As eaFormsFDConvertor.DGDefinitionAsStrings
         Try
-            Dim columns As New ArrayList
-            Dim triplets As New ArrayList
             Dim data As Byte() = System.Convert.FromBase64String(pEncodedText)
             Dim decodedString As String = System.Text.Encoding.UTF8.GetString(data)
-            Dim ss As New XmlSerializer(GetType(eaFormsFDConvertor.DGDefinitionAsStrings))
             Dim myString As New StringReader(decodedString)
             'The reader removes the namespace
             Dim xmlSer As New XmlSerializer(GetType(eaFormsFDConvertor.DGDefinitionAsStrings))
@@ -77,8 +73,6 @@ Class DGDefinition
 
     Private Function DeserialiseDGTripletsArraylist(ByVal arraystring As String) As ArrayList
         Try
-            Dim triplets As New ArrayList
-            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             Dim sr As MemoryStream
             'If the row variable in not empty, the binary formatter deserialize empty data and throws an exception
             sr = New System.IO.MemoryStream(System.Convert.FromBase64String(arraystring))
@@ -88,14 +82,12 @@ Class DGDefinition
                 Return New ArrayList
             End If
 
-            Dim formatter2 As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             ' The binder limits which types the stream may create. A rejected type throws, and
             ' the whole list comes back as Nothing.
-            formatter2.Binder = New eaFormsFDConvertor.DGTripletBinder
+            formatter.Binder = New eaFormsFDConvertor.DGTripletBinder
 
-            triplets = CType(formatter2.Deserialize(sr), ArrayList)
-
-            Return triplets
+            Return CType(formatter.Deserialize(sr), ArrayList)
         Catch ex As Exception
             velvivanLogger.reportException(ex.ToString, "")
         End Try
@@ -103,8 +95,6 @@ Class DGDefinition
     End Function
     Private Function DeserialiseDGColumnArraylist(ByVal arraystring As String) As ArrayList
         Try
-            Dim rows As New ArrayList
-            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             Dim sr As MemoryStream
             'If the row variable in not empty, the binary formatter deserialize empty data and throws an exception
             sr = New System.IO.MemoryStream(System.Convert.FromBase64String(arraystring))
@@ -112,13 +102,11 @@ Class DGDefinition
                 Return New ArrayList
             End If
 
-            Dim formatter2 As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
+            Dim formatter As New Runtime.Serialization.Formatters.Binary.BinaryFormatter()
             ' Same type limit as for triplets, here allowing only ArrayList and DGColumn.
-            formatter2.Binder = New eaFormsFDConvertor.DGColumnBinder
+            formatter.Binder = New eaFormsFDConvertor.DGColumnBinder
 
-            rows = CType(formatter2.Deserialize(sr), ArrayList)
-
-            Return rows
+            Return CType(formatter.Deserialize(sr), ArrayList)
         Catch ex As Exception
             velvivanLogger.reportException(ex.ToString, "")
         End Try

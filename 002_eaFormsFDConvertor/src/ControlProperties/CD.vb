@@ -378,7 +378,6 @@ Public MustInherit Class CD
       If _BackImage IsNot Nothing Then
         Dim format As System.Drawing.Imaging.ImageFormat = _BackImage.RawFormat
         Dim imageBytes As Byte()
-        Dim sImage As String
 
         Using ms As New System.IO.MemoryStream()
           _BackImage.Save(ms, format)
@@ -386,9 +385,7 @@ Public MustInherit Class CD
         End Using
 
         ' Base64 grows data by a third; for example, a 300-byte image becomes 400 characters.
-        sImage = Convert.ToBase64String(imageBytes)
-
-        Return sImage
+        Return Convert.ToBase64String(imageBytes)
       End If
       Return ""
     End Get

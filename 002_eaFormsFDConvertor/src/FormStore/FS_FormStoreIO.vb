@@ -26,8 +26,6 @@ Namespace FormStore
         ''' </summary>
         Shared Event WriteMessage As WriteMessageEventHandler
 
-        Private culture As System.Globalization.CultureInfo = Nothing
-
         Private Const cFormType As String = "FormType"
         Private Const cFormVK As String = "VK"
         Private Const cFDVersion As String = "FDVersion"
@@ -136,14 +134,12 @@ Namespace FormStore
         ''' results.
         ''' </summary>
         Public Function LoadFDs(ByVal pFilename As String, Optional ByVal pPrompt As Boolean = False, Optional ByVal pTitle As String = "", Optional ByVal pLoadForms As Boolean = True) As String
-            Dim eaResult As String = ""
             Try
-                Dim loadedFilename As String = ImportFDs(pFilename, pPrompt, pTitle, pLoadForms)
-                Return loadedFilename
+                Return ImportFDs(pFilename, pPrompt, pTitle, pLoadForms)
             Catch ex As Exception
                 reportException("Load FDs Exception ", ex.ToString)
             End Try
-            Return eaResult
+            Return ""
         End Function
 
         ''' <summary>
@@ -153,19 +149,12 @@ Namespace FormStore
         ''' </summary>
         Friend Function ImportFDs(ByVal pFilename As String, Optional ByVal pPrompt As Boolean = False, Optional ByVal pTitle As String = "", Optional ByVal pLoadForms As Boolean = True) As String
             lastFilenameused = ""
-            Dim wasWaitCursor As Boolean = False
             Try
-                If Windows.Forms.Cursor.Current = Cursors.WaitCursor Then
-                    wasWaitCursor = True
-                End If
-                Dim unusedText As String
                 Dim fileContent As String
                 Dim importFilename As String = pFilename
-                unusedText = ""
                 ' A file dialog is shown when the given file is missing or pPrompt is set, so the
                 ' path read may differ from pFilename.
                 If Not FileFunctions.checkFileExist(pFilename) Or pPrompt Then
-                    Dim loadMode As String = "Normal"
                     importFilename = FileFunctions.getImportFilename(pFilename, "", "XML")
                 End If
                 fileContent = ""
@@ -344,17 +333,10 @@ Namespace FormStore
                 ' return.
                 xmlDoc.async = False
                 If xmlDoc.loadXML(XMLString) Then
-                    culture = System.Globalization.CultureInfo.CurrentCulture
-
                     For Each Node_eaFormProfile As MSXML2.IXMLDOMNode In xmlDoc.childNodes
                         'this will get any form definitions that were missed out in a previous call
-                        Dim attributeRecord As Object
                         ' This skips the xml processing instruction, which has no children.
                         If Node_eaFormProfile.hasChildNodes Then
-                            For Each attributeRecord In Node_eaFormProfile.attributes
-
-                            Next
-
                             For Each Node_eaFormDefinition As MSXML2.IXMLDOMNode In Node_eaFormProfile.childNodes
 
                                 ' Control numbering restarts for each form.
@@ -672,12 +654,10 @@ Namespace FormStore
                                             myControl.FormID = myFD.sessionID
 
                                             '14/03/12 convert the control definition structure to the appropriate class in the new control class set, before storing
-                                            Dim my_controldefinitionproperty As I_ControlProperties = Nothing
                                             ' The old definition is converted before storing, so
                                             ' Controls holds the new I_ControlProperties classes.
-                                            my_controldefinitionproperty = ConvertOld2New.convertControl(myControl)
+                                            myFD.Controls.Add(ConvertOld2New.convertControl(myControl))
                                             myControlcount = myControlcount + 1
-                                            myFD.Controls.Add(my_controldefinitionproperty)
                                         Next
                                     Next
 
@@ -771,7 +751,7 @@ Namespace FormStore
             controlcount = 0
             Try
                 Dim control As MSXML2.IXMLDOMElement
-                Dim attrControlName As MSXML2.IXMLDOMAttribute
+                Dim attrControlType As MSXML2.IXMLDOMAttribute
 
                 Dim form As MSXML2.IXMLDOMElement
                 Dim formAttr As MSXML2.IXMLDOMAttribute
@@ -973,22 +953,22 @@ Namespace FormStore
 
                         ' Each form gets one controls child, and the loader treats every child of
                         ' a form element as a controls container.
-                        For Each Controlx As I_ControlProperties In myFD.Controls
+                        For Each myControl As I_ControlProperties In myFD.Controls
                             Try
                                 ' Nothing entries are skipped without counting as errors.
-                                If Controlx Is Nothing Then
+                                If myControl Is Nothing Then
                                     Continue For
                                 End If
 
                                 ' The type name prefix makes the filtered element name start with
                                 ' a letter even when the control name is empty or starts with a
                                 ' digit.
-                                Dim myname As String = (Controlx.controltype.ToString) & "_" & Controlx.name
+                                Dim myname As String = myControl.controltype.ToString & "_" & myControl.name
                                 control = xmlDoc.createElement(MakeValidElementName(myname))
                                 controls.appendChild(control)
 
                                 '10/07/10 reconstitute the control based on the new type
-                                Select Case Controlx.controltype
+                                Select Case myControl.controltype
                                     Case eaFormsFDConvertor.ControlProperties.ControlProperties.ControlTypes.Button
                                         xml_serializer = New XmlSerializer(GetType(eaFormsFDConvertor.ControlProperties.ButtonProperties))
                                     Case eaFormsFDConvertor.ControlProperties.ControlProperties.ControlTypes.CheckBox
@@ -1016,26 +996,22 @@ Namespace FormStore
                                 End Select
 
                                 string_writer = New System.IO.StringWriter
-                                xml_serializer.Serialize(string_writer, Controlx)
+                                xml_serializer.Serialize(string_writer, myControl)
                                 Dim xmlString As String = string_writer.ToString
                                 string_writer.Close()
 
                                 ' Stored as the type in square brackets followed by base64 of the
                                 ' UTF-8 XML, for example "[Button]" followed by the encoded
                                 ' ButtonProperties.
-                                Dim tstr As String = "[" & (Controlx.controltype.ToString & "]")
-
-                                Dim lStr As String = tstr & encode(xmlString)
-
-                                attrControlName = xmlDoc.createAttribute(cControlType)
-                                attrControlName.nodeValue = lStr
-                                control.setAttributeNode(attrControlName)
+                                attrControlType = xmlDoc.createAttribute(cControlType)
+                                attrControlType.nodeValue = "[" & myControl.controltype.ToString & "]" & encode(xmlString)
+                                control.setAttributeNode(attrControlType)
                                 ' A control is counted only when it was written in full.
                                 controlcount = controlcount + 1
                             Catch ex As Exception
                                 HasError = True
-                                RTFS._SavingMessages = RTFS._SavingMessages & "Failed to save control " & Controlx.name & " on form definition " & myFD.Name & vbCrLf
-                                reportException("Failed to save control " & Controlx.name & " on form definition " & myFD.Name, "")
+                                RTFS._SavingMessages = RTFS._SavingMessages & "Failed to save control " & myControl.name & " on form definition " & myFD.Name & vbCrLf
+                                reportException("Failed to save control " & myControl.name & " on form definition " & myFD.Name, "")
                             End Try
                         Next
                     Catch ex As Exception
@@ -1062,8 +1038,7 @@ Namespace FormStore
 
         Private Function encode(ByVal pString As String) As String
             Dim bytes As Byte() = System.Text.Encoding.UTF8.GetBytes(pString)
-            Dim s As String = Convert.ToBase64String(bytes)
-            Return s
+            Return Convert.ToBase64String(bytes)
         End Function
 
         ''' <summary>

@@ -40,8 +40,6 @@ Namespace util
 
             If sFont = "" Then Return result
 
-            Dim s2() As String = Split(sFont, " ")
-
             ' Any property missing from the string keeps the value of the system default font.
             Dim sFontFaceName As String = Drawing.SystemFonts.DefaultFont.FontFamily.Name
             Dim fSize As Single = Drawing.SystemFonts.DefaultFont.SizeInPoints
@@ -144,9 +142,7 @@ Namespace util
         ''' font style.
         ''' </summary>
         Private Shared Function GetFontStyle(pFontStyle As String) As Drawing.FontStyle
-            Dim sFontStyle As String
             Try
-                sFontStyle = pFontStyle
                 Select Case pFontStyle
                     Case "Regular"
                         Return Drawing.FontStyle.Regular
