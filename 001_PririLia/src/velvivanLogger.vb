@@ -128,7 +128,7 @@ Public Class velvivanLogger
                         Dim company As String = My.Application.Info.CompanyName
                         Dim copyright As String = My.Application.Info.Copyright
                         Dim osV = Environment.OSVersion.ToString
-                        Dim machineName = "Machine Name = " + Environment.MachineName.ToString
+                        Dim machineName = "Machine Name = " + Environment.MachineName
                         theTraceWindow.LBTrace.Items.Add(copyright)
                         theTraceWindow.LBTrace.Items.Add(company)
                         theTraceWindow.LBTrace.Items.Add(osV)
@@ -219,7 +219,7 @@ Public Class velvivanLogger
             Dim copyright As String = My.Application.Info.Copyright
             Dim company As String = My.Application.Info.CompanyName
             Dim osV = Environment.OSVersion.ToString
-            Dim machineName = "Machine Name = " + Environment.MachineName.ToString
+            Dim machineName = "Machine Name = " + Environment.MachineName
 
             write(copyright, _TraceLevel)
             write(company, _TraceLevel)

@@ -192,7 +192,7 @@ Namespace util
             Dim fontstring As String
             Dim sFontFaceName As String, sFontSize As String, sFontStyle As String, sCharset As String, sVerticalFont As String
             Try
-                sFontFaceName = pFont.Name.ToString
+                sFontFaceName = pFont.Name
                 sFontSize = ConvertFontSizeInPointToString(pFont.SizeInPoints)
                 sCharset = pFont.GdiCharSet.ToString
                 sVerticalFont = pFont.GdiVerticalFont.ToString
