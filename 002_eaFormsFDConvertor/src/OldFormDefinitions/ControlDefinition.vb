@@ -47,9 +47,9 @@ Namespace OldFormDefinitions
         Public Property SaveOnChange As Boolean = False    'Defines if directly after leaving the control a save action must take place
         Public Property BorderStyle As String = "None"    'Defines if the control must display a 1 pixel bounding line Can be None or FixedSingle only
         Public Property TextAlign As String = ""    'Left, Right or Center only when the container is a textbox 
-        Public Property BackColor As String = "F5F5F5"    'Backcolor of the control
+        Public Property BackColor As String = eaForms_DefaultControlBackColor    'Backcolor of the control
         Public Property BackImage As Image = Nothing    'Picture which will be displayed as background image in the container
-        Public Property ForeColor As String = "000000"    'The color of the MainText
+        Public Property ForeColor As String = eaForms_DefaultControlForeColor    'The color of the MainText
         Public Property Font As System.Drawing.Font = eaForms_DefaultFont  'The font of the MainText
         ''' <summary>
         ''' Stays Color.Empty unless the copy constructor sets it, as does FC.
