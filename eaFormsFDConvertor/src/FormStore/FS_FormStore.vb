@@ -22,7 +22,7 @@ Namespace FormStore
     Partial Public Class FS_FormStore
         'this class encompasses the form definition store - this is the store of form definitions that are shared between the design time and runtime tools
 
-        'note that it is expected that the form store will be a singleton, not designed to be genral2 purpose to load multiple collections of form definitions
+        'note that it is expected that the form store will be a singleton, not designed to be general purpose to load multiple collections of form definitions
         ' the objective is for the runtime use of the code to load a single form definition collection from XML
         ' the objective is also that the same design tool will then subsequently read/write the same form definition collection from the repository
 
